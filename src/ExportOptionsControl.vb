@@ -70,10 +70,11 @@ Public Class ExportOptionsControl
             ElseIf options.Format = "Electronic Document" Then
                 uxEdocRadioButton.Checked = True
             Else
-                Me.uxImagesRadioButton.Checked = True
                 ' Format must match an item text exactly, because Save stores
-                ' uxFormatComboBox.Text.
+                ' uxFormatComboBox.Text. It is selected before the button is checked, so the
+                ' layout that checking sets follows the loaded format.
                 uxFormatComboBox.SelectedItem = options.Format
+                Me.uxImagesRadioButton.Checked = True
             End If
             uxIncludeAnnotationsCheckBox.Checked = options.IncludeAnnotations
             uxIncludeStickyNotesCheckBox.Checked = options.IncludeStickyNotes

@@ -27,10 +27,9 @@ Partial Class LicenseControl
         '
         'uxStatusLabel
         '
-        Me.uxStatusLabel.AutoSize = True
         Me.uxStatusLabel.Location = New System.Drawing.Point(0, 0)
-        Me.uxStatusLabel.MaximumSize = New System.Drawing.Size(200, 0)
         Me.uxStatusLabel.Name = "uxStatusLabel"
+        Me.uxStatusLabel.Size = New System.Drawing.Size(200, 40)
         Me.uxStatusLabel.TabIndex = 0
         '
         'LicenseControl

@@ -1,5 +1,5 @@
 ' Stand-in for the designer's property panels: the edit panel base that binds a UserControl to one
-' property of an activity proxy, and the token text box with its menu of the activity's tokens.
+' property of an activity proxy, and the token text box that holds the activity's tokens.
 
 Imports Laserfiche.ComponentModel
 Imports Laserfiche.Custom.Activities.Design
@@ -133,8 +133,8 @@ Namespace Laserfiche.Workflow.UI
     End Class
 
     ''' <summary>
-    ''' A text box whose menu inserts the activity's tokens. Value is its text and ValueChanged fires
-    ''' on every edit; the designer-set properties below only hold their values.
+    ''' A text box that holds the activity's tokens. Value is its text and ValueChanged fires on
+    ''' every edit; the designer-set properties below only hold their values.
     ''' </summary>
     Public Class TokenTextboxWithMenu
         Inherits UserControl
@@ -144,7 +144,6 @@ Namespace Laserfiche.Workflow.UI
         Public Event ValueChanged As EventHandler(Of ChangedEventArgs(Of String))
 
         Public Sub New()
-            TextBox.ContextMenuStrip = New ContextMenuStrip()
             Controls.Add(TextBox)
             AddHandler TextBox.TextChanged, AddressOf TextBox_TextChanged
         End Sub
@@ -172,17 +171,10 @@ Namespace Laserfiche.Workflow.UI
 
         Public Sub ClearProxyTokens()
             Tokens.Clear()
-            TextBox.ContextMenuStrip.Items.Clear()
-            TextBox.ContextMenuStrip.Items.Add(NoTokensAvailableMessage).Enabled = False
         End Sub
 
         Public Sub SetProxyTokens(proxy As IActivityProxyEx)
             Tokens.AddRange(New TokenService().RetrieveTokenDataFromContextActivity(proxy).GetAllTokens())
-            TextBox.ContextMenuStrip.Items.Clear()
-            For Each token As Token In Tokens
-                Dim text As String = "%(" & token.FullName & ")"
-                TextBox.ContextMenuStrip.Items.Add(token.FullName, Nothing, Sub() If Not TextBox.ReadOnly Then TextBox.SelectedText = text)
-            Next
         End Sub
 
         Private Sub TextBox_TextChanged(sender As Object, e As EventArgs)
