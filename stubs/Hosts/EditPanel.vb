@@ -24,15 +24,11 @@ End Namespace
 Namespace Laserfiche.ComponentModel
 
     Public Class PropertyValueChangedEventArgs
-        Inherits EventArgs
+        Inherits ChangedEventArgs(Of Object)
 
         Public Sub New(oldValue As Object, newValue As Object)
-            Me.OldValue = oldValue
-            Me.NewValue = newValue
+            MyBase.New(oldValue, newValue)
         End Sub
-
-        Public ReadOnly Property OldValue As Object
-        Public ReadOnly Property NewValue As Object
     End Class
 
 End Namespace
