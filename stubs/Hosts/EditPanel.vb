@@ -10,12 +10,10 @@ Namespace Laserfiche
     Public Class ChangedEventArgs(Of T)
         Inherits EventArgs
 
-        Public Sub New(oldValue As T, newValue As T)
-            Me.OldValue = oldValue
+        Public Sub New(newValue As T)
             Me.NewValue = newValue
         End Sub
 
-        Public ReadOnly Property OldValue As T
         Public ReadOnly Property NewValue As T
     End Class
 
@@ -26,8 +24,8 @@ Namespace Laserfiche.ComponentModel
     Public Class PropertyValueChangedEventArgs
         Inherits ChangedEventArgs(Of Object)
 
-        Public Sub New(oldValue As Object, newValue As Object)
-            MyBase.New(oldValue, newValue)
+        Public Sub New(newValue As Object)
+            MyBase.New(newValue)
         End Sub
     End Class
 
@@ -71,9 +69,8 @@ Namespace Laserfiche.UI.EditPanel
                 Return _value
             End Get
             Set(value As Object)
-                Dim oldValue As Object = _value
                 _value = value
-                OnValueChanged(New PropertyValueChangedEventArgs(oldValue, value))
+                OnValueChanged(New PropertyValueChangedEventArgs(value))
             End Set
         End Property
 
@@ -135,8 +132,6 @@ Namespace Laserfiche.Workflow.UI
     Public Class TokenTextboxWithMenu
         Inherits UserControl
 
-        Private _lastValue As String = ""
-
         Public Event ValueChanged As EventHandler(Of ChangedEventArgs(Of String))
 
         Public Sub New()
@@ -174,9 +169,7 @@ Namespace Laserfiche.Workflow.UI
         End Sub
 
         Private Sub TextBox_TextChanged(sender As Object, e As EventArgs)
-            Dim oldValue As String = _lastValue
-            _lastValue = TextBox.Text
-            RaiseEvent ValueChanged(Me, New ChangedEventArgs(Of String)(oldValue, _lastValue))
+            RaiseEvent ValueChanged(Me, New ChangedEventArgs(Of String)(TextBox.Text))
         End Sub
 
         Public Property ArrangeByTabOrder As Boolean

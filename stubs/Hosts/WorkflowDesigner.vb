@@ -55,17 +55,11 @@ Namespace Laserfiche.Workflow.ComponentModel
     Public Class PropertyChangedEventArgs
         Inherits EventArgs
 
-        Public Sub New(activity As Object, propertyName As String, oldValue As Object, newValue As Object)
-            Me.Activity = activity
+        Public Sub New(propertyName As String)
             Me.PropertyName = propertyName
-            Me.OldValue = oldValue
-            Me.NewValue = newValue
         End Sub
 
-        Public ReadOnly Property Activity As Object
         Public ReadOnly Property PropertyName As String
-        Public ReadOnly Property OldValue As Object
-        Public ReadOnly Property NewValue As Object
     End Class
 
     Public Class Token
@@ -170,10 +164,7 @@ Namespace Laserfiche.Custom.Activities.Design
         Inherits Attribute
 
         Public Sub New(resourceName As String, isEmbedded As Boolean)
-            Me.ResourceName = resourceName
         End Sub
-
-        Public ReadOnly Property ResourceName As String
     End Class
 
     <AttributeUsage(AttributeTargets.Class)>
@@ -252,9 +243,8 @@ Namespace Laserfiche.Custom.Activities.Design
                 Return _entryInformation
             End Get
             Set(value As EntryInformation82)
-                Dim oldValue As EntryInformation82 = _entryInformation
                 _entryInformation = value
-                OnPropertyChanged(EntryInformationPropertyName, oldValue, value)
+                OnPropertyChanged(EntryInformationPropertyName, Nothing, value)
             End Set
         End Property
 
@@ -268,13 +258,13 @@ Namespace Laserfiche.Custom.Activities.Design
 
         Protected Sub OnPropertyChanged(propertyName As String, oldValue As Object, newValue As Object)
             If Workflow IsNot Nothing Then
-                Workflow.RaiseActivityPropertyChanged(New PropertyChangedEventArgs(Me, propertyName, oldValue, newValue))
+                Workflow.RaiseActivityPropertyChanged(New PropertyChangedEventArgs(propertyName))
             End If
         End Sub
 
         ''' <summary>Tells the workflow that a property changed inside its value.</summary>
         Protected Sub NotifyPropertyRefresh(propertyName As String, validate As Boolean, refreshPanel As Boolean, markDirty As Boolean)
-            OnPropertyChanged(propertyName, GetProperty(propertyName), GetProperty(propertyName))
+            OnPropertyChanged(propertyName, Nothing, Nothing)
         End Sub
 
         Protected Sub RefreshActivitySummary()
