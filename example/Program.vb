@@ -65,17 +65,21 @@ Module Program
     Private Sub Design(workflowPath As String)
         Dim proxy As DocumentExportActivityProxy = LoadActivity(workflowPath)
         Dim isReadOnly As Boolean = File.Exists(workflowPath) AndAlso New FileInfo(workflowPath).IsReadOnly
-        Dim layout As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .AutoScroll = True}
+        ' The panels are laid out for a font of 6 x 13 and set fixed heights when a value loads; this
+        ' font measures that under Mono. Each panel joins the layout before its value loads, so the
+        ' inherited font rescales its controls first.
+        Dim layout As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .AutoScroll = True,
+                                                .Font = New Drawing.Font(Drawing.FontFamily.GenericSansSerif, 7.5F)}
         For Each editedProperty As PropertyInfo In proxy.GetType().GetProperties().
                 Where(Function(p) p.GetCustomAttribute(Of CustomEditControlAttribute)() IsNot Nothing).
                 OrderBy(Function(p) p.GetCustomAttribute(Of SortIndexAttribute)().Index)
             Dim panel As EditPanelControlBase = CType(Activator.CreateInstance(editedProperty.GetCustomAttribute(Of CustomEditControlAttribute)().ControlType), EditPanelControlBase)
-            panel.Context = New EditPanelContext(proxy, editedProperty.Name)
-            panel.RefreshValue()
-            panel.ReadOnly = isReadOnly
             layout.Controls.Add(New Label With {.Text = editedProperty.GetCustomAttribute(Of ComponentModel.DisplayNameAttribute)().DisplayName,
                                                 .AutoSize = True, .Font = New Drawing.Font(layout.Font, Drawing.FontStyle.Bold)})
             layout.Controls.Add(panel)
+            panel.Context = New EditPanelContext(proxy, editedProperty.Name)
+            panel.RefreshValue()
+            panel.ReadOnly = isReadOnly
         Next
         Using form As New Form With {.Text = "Document Export" & If(isReadOnly, " (read-only)", ""), .Width = 300, .Height = 800}
             form.Controls.Add(layout)
