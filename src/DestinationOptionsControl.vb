@@ -64,6 +64,8 @@ Partial Public Class DestinationOptionsControl
         Me.SuspendLayout()
         Try
             Dim options As DestinationOptions = TryCast(Me.Value, DestinationOptions)
+            ' A Value that holds no options, as on a new activity, shows a new activity's options.
+            If options Is Nothing Then options = New DestinationOptions()
             Me.uxPathTokenBox.Value = options.Path
             Me.uxFilenameTokenBox.Value = options.Filename
 

@@ -62,9 +62,10 @@ Public Class ExportOptionsControl
     Public Sub Load()
         isLoading = True
         Try
-            ' Value must hold an ExportOptions. TryCast gives Nothing otherwise, and the next line
-            ' then throws.
+            ' A Value that holds no ExportOptions, as on a new activity, shows a new activity's
+            ' options.
             Dim options As ExportOptions = TryCast(Me.Value, ExportOptions)
+            If options Is Nothing Then options = New ExportOptions()
             If options.Format = "Text" Then
                 uxTextRadioButton.Checked = True
             ElseIf options.Format = "Electronic Document" Then
@@ -186,10 +187,6 @@ Public Class ExportOptionsControl
     End Sub
 
     Private Sub FormatComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxFormatComboBox.SelectedIndexChanged
-        If isLoading Then
-            Return
-        End If
-
         Dim IsImageExportDocType As Boolean = False
         Dim NewHeight As Integer
         If uxFormatComboBox.Text = "PDF (color/grayscale)" Then
@@ -204,7 +201,11 @@ Public Class ExportOptionsControl
         ScaleLabel.Enabled = IsImageExportDocType
         Me.Height = NewHeight
 
-        Save()
+        ' During Load the layout still follows the loaded format, since the Images button may
+        ' already be checked and then raises nothing, but nothing is saved.
+        If Not isLoading Then
+            Save()
+        End If
     End Sub
 
     Private Sub RotationComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxRotationComboBox.SelectedIndexChanged

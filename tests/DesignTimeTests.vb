@@ -148,6 +148,23 @@ Public Class DesignTimeTests
             Find(Of ComboBox)(panel, "uxFormatComboBox").SelectedItem = "PDF (color/grayscale)"
             Assert.Equal(190, panel.Height)
             Assert.False(Find(Of ComboBox)(panel, "uxRotationComboBox").Enabled)
+            panel.Value = New ExportOptions With {.Format = "TIFF-LZW (color/grayscale)"}
+            Assert.Equal(310, panel.Height)
+            panel.Value = New ExportOptions With {.Format = "PDF (color/grayscale)"}
+            Assert.Equal(190, panel.Height)
+            Assert.False(Find(Of ComboBox)(panel, "uxRotationComboBox").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PanelsWithoutOptionsShowANewActivitysOptions()
+        _proxy.DestinationOptions = Nothing
+        _proxy.ExportOptions = Nothing
+        Using panel As DestinationOptionsControl = OpenPanel(Of DestinationOptionsControl)("DestinationOptions")
+            Assert.Equal("", Find(Of TokenTextboxWithMenu)(panel, "uxPathTokenBox").Value)
+        End Using
+        Using panel As ExportOptionsControl = OpenPanel(Of ExportOptionsControl)("ExportOptions")
+            Assert.Equal("PDF (color/grayscale)", Find(Of ComboBox)(panel, "uxFormatComboBox").SelectedItem)
         End Using
     End Sub
 
