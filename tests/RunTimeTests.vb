@@ -165,6 +165,19 @@ Public Class RunTimeTests
     End Sub
 
     <Fact>
+    Public Sub ExistingPageFilesFollowTheChoice()
+        Directory.CreateDirectory(_folder)
+        File.WriteAllText(Path.Combine(_folder, "Invoice, Page 1.png"), "old")
+        Dim export As New ExportOptions With {.Format = "PNG (color/grayscale)"}
+        Assert.Equal({String.Format("Error: File '{0}\Invoice, Page 1.png' already exists.", _folder)}, Run(Document("one", "two"), Destination(filenameOptions:=FilenameAlreadyExistsOptions.ReportError), export))
+        Assert.Equal("old", Written("Invoice, Page 1.png"))
+        Assert.Empty(Run(Document("one", "two"), Destination(filenameOptions:=FilenameAlreadyExistsOptions.Rename), export))
+        Assert.Equal("old", Written("Invoice, Page 1.png"))
+        Assert.EndsWith("pages=1", Written("Invoice, Page 1 (1).png"))
+        Assert.EndsWith("pages=2", Written("Invoice, Page 2 (1).png"))
+    End Sub
+
+    <Fact>
     Public Sub TextWritesThePagesText()
         Assert.Empty(Run(Document("one", "two"), Destination()))
         Assert.Equal("one" & Environment.NewLine & "two", Written("Invoice.txt"))

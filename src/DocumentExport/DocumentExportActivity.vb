@@ -293,9 +293,9 @@ Namespace DocumentExport
                             End If
                         Case CStr(FilenameOptions.OverwriteIfNewer)
                             ' Check export document last modified date property against existing document last modified date
-                            Dim destinationFileDateModified As DateTime = File.GetCreationTime(fullPath)
+                            Dim destinationFileDateModified As DateTime = File.GetLastWriteTime(fullPath)
                             ' The existing file is kept when the document last changed before the
-                            ' file's creation time. Equal times overwrite.
+                            ' file's last write time. Equal times overwrite.
                             If docX.LastChanged < destinationFileDateModified Then
                                 pass = False
                             Else
@@ -416,62 +416,65 @@ Namespace DocumentExport
                 End Try
             End Sub
             ''' <summary>
-            ''' Writes one file per page. CheckFileOptions runs once with the base file name; the
-            ''' per-page names are then written directly.
+            ''' Writes one file per page. CheckFileOptions runs for each page with the name that page
+            ''' is written to.
             ''' </summary>
             Private Sub ExportPages(ByVal docX As LFDocument, ByVal destinationOptions As DestinationOptions, ByVal extension As String, ByVal format As Document_Format, ByVal exportOptions As ExportOptions, ByVal writeEmptyFile As Boolean, ByRef activityResults As ActivityResults)
                 If docX.PageCount = 0 And writeEmptyFile Then
                     ExportEmptyDocument(docX, destinationOptions, extension, activityResults)
                 Else
                     Try
-                        ' Check file overwrite options
-                        If (Me.CheckFileOptions(docX, destinationOptions, extension, activityResults)) Then
-                            ' Save the document
-                            Dim pageCollection As LFDocumentPages = docX.Pages
-                            ' Page indexes here run from 1 to Count.
-                            For pageNumber As Integer = 1 To pageCollection.Count
-                                Dim exporter As New DocumentExporter
-                                Dim destinationName As String
-                                ' A single-page document keeps the plain name. Otherwise each page
-                                ' gets a suffix, as in "Scan, Page 3.png".
-                                If docX.PageCount = 1 Then
-                                    destinationName = destinationOptions.Filename
-                                Else
-                                    destinationName = destinationOptions.Filename & ", Page " & pageNumber.ToString()
-                                End If
+                        ' Save the document
+                        Dim pageCollection As LFDocumentPages = docX.Pages
+                        ' Page indexes here run from 1 to Count.
+                        For pageNumber As Integer = 1 To pageCollection.Count
+                            Dim exporter As New DocumentExporter
+                            Dim destinationName As String
+                            ' A single-page document keeps the plain name. Otherwise each page
+                            ' gets a suffix, as in "Scan, Page 3.png".
+                            If docX.PageCount = 1 Then
+                                destinationName = destinationOptions.Filename
+                            Else
+                                destinationName = destinationOptions.Filename & ", Page " & pageNumber.ToString()
+                            End If
 
-                                Dim fullPath As String = destinationOptions.Path & destinationName
-                                If Not fullPath.EndsWith(extension, True, System.Globalization.CultureInfo.CurrentCulture) Then
-                                    fullPath &= extension
-                                End If
-                                exporter.Annotate = exportOptions.IncludeAnnotations
-                                exporter.IncludeStickyNotes = exportOptions.IncludeStickyNotes
-                                exporter.BlackoutRedactions = exportOptions.BlackoutRedactions
-                                exporter.Scale = exportOptions.ImageScale
+                            ' Check file overwrite options on the name this page is written to.
+                            ' AppendNumbers may rename it.
+                            Dim pageOptions As New DestinationOptions With {.Path = destinationOptions.Path, .Filename = destinationName, .FilenameOptions = destinationOptions.FilenameOptions}
+                            If Not Me.CheckFileOptions(docX, pageOptions, extension, activityResults) Then
+                                Continue For
+                            End If
+                            Dim fullPath As String = destinationOptions.Path & pageOptions.Filename
+                            If Not fullPath.EndsWith(extension, True, System.Globalization.CultureInfo.CurrentCulture) Then
+                                fullPath &= extension
+                            End If
+                            exporter.Annotate = exportOptions.IncludeAnnotations
+                            exporter.IncludeStickyNotes = exportOptions.IncludeStickyNotes
+                            exporter.BlackoutRedactions = exportOptions.BlackoutRedactions
+                            exporter.Scale = exportOptions.ImageScale
 
-                                Select Case exportOptions.ImageRotation
-                                    Case "No rotation"
-                                        exporter.Rotation = Image_Rotation_Amount.Rotate0
-                                    Case "90 degrees"
-                                        exporter.Rotation = Image_Rotation_Amount.Rotate90
-                                    Case "180 degrees"
-                                        exporter.Rotation = Image_Rotation_Amount.Rotate180
-                                    Case "270 degrees"
-                                        exporter.Rotation = Image_Rotation_Amount.Rotate270
-                                    Case Else
-                                        exporter.Rotation = Image_Rotation_Amount.Rotate0
-                                End Select
+                            Select Case exportOptions.ImageRotation
+                                Case "No rotation"
+                                    exporter.Rotation = Image_Rotation_Amount.Rotate0
+                                Case "90 degrees"
+                                    exporter.Rotation = Image_Rotation_Amount.Rotate90
+                                Case "180 degrees"
+                                    exporter.Rotation = Image_Rotation_Amount.Rotate180
+                                Case "270 degrees"
+                                    exporter.Rotation = Image_Rotation_Amount.Rotate270
+                                Case Else
+                                    exporter.Rotation = Image_Rotation_Amount.Rotate0
+                            End Select
 
-                                exporter.Format = format
-                                ' Clearing the marks first makes the exporter receive only the
-                                ' current page.
-                                pageCollection.UnmarkAllPages()
-                                pageCollection.MarkPageByIndex(pageNumber)
-                                exporter.AddSourcePages(pageCollection)
-                                exporter.ExportToFile(fullPath)
-                                exporter = Nothing
-                            Next
-                        End If
+                            exporter.Format = format
+                            ' Clearing the marks first makes the exporter receive only the
+                            ' current page.
+                            pageCollection.UnmarkAllPages()
+                            pageCollection.MarkPageByIndex(pageNumber)
+                            exporter.AddSourcePages(pageCollection)
+                            exporter.ExportToFile(fullPath)
+                            exporter = Nothing
+                        Next
                     Catch ex As Exception
                         activityResults.ErrorList.Add("Error in ExportPages function. " + ex.Message)
 
