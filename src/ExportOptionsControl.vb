@@ -129,25 +129,25 @@ Public Class ExportOptionsControl
         ' only on the checked one runs this once per switch.
         If CType(sender, RadioButton).Checked Then
             Dim IsImageExportDocType As Boolean = False
-            Dim IsMetaDataCheckboxChecked As Boolean = True
+            Dim IsMetaDataCheckboxEnabled As Boolean = True
             Dim IsRedactionCheckboxEnabled As Boolean = True
             Dim NewHeight As PanelHeight
             If uxTextRadioButton.Checked Then
                 uxFormatComboBox.Visible = False
                 IsImageExportDocType = False
-                IsMetaDataCheckboxChecked = False
+                IsMetaDataCheckboxEnabled = False
                 IsRedactionCheckboxEnabled = True
                 NewHeight = PanelHeight.ExportTextDoc
             ElseIf uxEdocRadioButton.Checked Then
                 uxFormatComboBox.Visible = False
                 IsImageExportDocType = False
-                IsMetaDataCheckboxChecked = False
+                IsMetaDataCheckboxEnabled = False
                 IsRedactionCheckboxEnabled = False
                 NewHeight = PanelHeight.ExportEdoc
             Else
                 uxImagesRadioButton.Checked = True
                 uxFormatComboBox.Visible = True
-                IsMetaDataCheckboxChecked = True
+                IsMetaDataCheckboxEnabled = True
                 IsRedactionCheckboxEnabled = True
                 If uxFormatComboBox.Text = "PDF (color/grayscale)" Then
                     IsImageExportDocType = False
@@ -158,8 +158,8 @@ Public Class ExportOptionsControl
                 End If
             End If
 
-            uxIncludeAnnotationsCheckBox.Enabled = IsMetaDataCheckboxChecked
-            uxIncludeStickyNotesCheckBox.Enabled = IsMetaDataCheckboxChecked
+            uxIncludeAnnotationsCheckBox.Enabled = IsMetaDataCheckboxEnabled
+            uxIncludeStickyNotesCheckBox.Enabled = IsMetaDataCheckboxEnabled
             uxBlackoutRedactionsCheckBox.Enabled = IsRedactionCheckboxEnabled
             uxRotationComboBox.Enabled = IsImageExportDocType
             uxScaleTrackBar.Enabled = IsImageExportDocType
@@ -178,7 +178,7 @@ Public Class ExportOptionsControl
     ''' <summary>
     ''' Setting Checked in code does not raise Click, so only user toggles reach Save.
     ''' </summary>
-    Private Sub BlackoutRedactionsCheckBox_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxBlackoutRedactionsCheckBox.Click, uxIncludeAnnotationsCheckBox.Click, uxIncludeStickyNotesCheckBox.Click
+    Private Sub CheckBox_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxBlackoutRedactionsCheckBox.Click, uxIncludeAnnotationsCheckBox.Click, uxIncludeStickyNotesCheckBox.Click
         If isLoading Then
             Return
         End If
