@@ -186,7 +186,7 @@ Namespace DocumentExport
                         End If
                         ' Create export destination if option is selected
                         If (Not ValidatePath(destinationOptions, activityResults)) Then
-                            ' ValidatePath returns False both when PathOptions is 2 and when
+                            ' ValidatePath returns False both when PathOptions is ReportError and when
                             ' creating the folder throws. Either case is reported as a missing
                             ' path.
                             Throw New Exception("Export destination path '" & destinationOptions.Path & "' does not exist.")
@@ -520,8 +520,8 @@ Namespace DocumentExport
 
             ''' <summary>
             ''' Select Case True takes the first true case, so an existing folder passes whatever
-            ''' PathOptions is. 0 creates the folder silently, 1 creates it with a warning, and 2
-            ''' fails. Any other value gives False.
+            ''' PathOptions is. CreateIt creates the folder silently, CreateItAndWarn creates it with a
+            ''' warning, and ReportError fails. Any other value gives False.
             ''' </summary>
             Private Function ValidatePath(ByVal destinationOptions As DestinationOptions, ByRef activityResults As ActivityResults) As Boolean
                 Dim pass As Boolean = False
@@ -530,15 +530,15 @@ Namespace DocumentExport
                         Case Directory.Exists(destinationOptions.Path)
                             ' path exists, lets proceed
                             pass = True
-                        Case (destinationOptions.PathOptions = 0)
+                        Case (destinationOptions.PathOptions = PathWithNoDestinationOptions.CreateIt)
                             ' create directory quietly
                             Directory.CreateDirectory(destinationOptions.Path)
                             pass = True
-                        Case (destinationOptions.PathOptions = 1)
+                        Case (destinationOptions.PathOptions = PathWithNoDestinationOptions.CreateItAndWarn)
                             Directory.CreateDirectory(destinationOptions.Path)
                             activityResults.WarningList.Add("Export destination path '" & destinationOptions.Path & "' was created.")
                             pass = True
-                        Case (destinationOptions.PathOptions = 2) 'Error
+                        Case (destinationOptions.PathOptions = PathWithNoDestinationOptions.ReportError) 'Error
                             pass = False
                     End Select
                 Catch ex As Exception
